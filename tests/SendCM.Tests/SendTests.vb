@@ -93,7 +93,6 @@ Public Class SendTests
             Assert.Equal("Bad Feedback", sendPack("W", New Byte() {83, 80}))
             Assert.Equal(New Byte() {83, 2, 87, 83, 83, 80, 83, 83}, received(8))
             Assert.Equal("Too long", sendPack("T", Nothing))
-            f.SerialPort1.Close()
         End Using
     End Sub
 End Class
