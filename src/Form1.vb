@@ -16,6 +16,7 @@ Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
+        Dim SBF As FileStream = Nothing
         Try
             Dim i As Integer
             For i = 0 To cboComPort.Items.Count - 1
@@ -55,7 +56,7 @@ Public Class Form1
             Button1.Enabled = False
             PathNameTB.Enabled = False
             cboComPort.Enabled = False
-            Dim SBF As FileStream = System.IO.File.Open(PathNameTB.Text, FileMode.Open)
+            SBF = System.IO.File.Open(PathNameTB.Text, FileMode.Open)
             ProgressBar1.Minimum = 0
             ' Length + 1 keeps every byte count below Maximum. A 250-byte file gives 251, with
             ' values 100, 200, 250.
@@ -67,11 +68,12 @@ Public Class Form1
             While True
                 Dim cnt As Integer = SBF.Read(rData, 0, 100)
                 Dim s As String
-                ' A chunk is resent until acknowledged. Port exceptions leave through the outer
-                ' Catch.
+                ' A chunk is resent while the device answers other than 'G'. No answer and port
+                ' exceptions leave through the outer Catch.
                 Do
                     s = SendPack("W", rData, cnt)
                     If s <> "Sent" Then ErrorListBox.Items.Insert(0, "write err: " + s)
+                    If s = "Too long" Then Throw New TimeoutException("write err: " + s)
                 Loop While s <> "Sent"
                 i2 += cnt
                 SetProgressValue(i2)
@@ -90,6 +92,7 @@ Public Class Form1
             SerialPort1.Close()
         Catch ex As Exception
             MsgBox(ex.Message)
+            If SBF IsNot Nothing Then SBF.Close()
             SerialPort1.Close()
             Button1.Enabled = True
             PathNameTB.Enabled = True

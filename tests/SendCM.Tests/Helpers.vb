@@ -27,7 +27,7 @@ Friend Class Line
 
     Sub Dispose() Implements IDisposable.Dispose
         For Each p As Process In Enumerable.Reverse(Processes)
-            p.Kill()
+            If Not p.HasExited Then p.Kill()
             p.WaitForExit()
         Next
         File.Delete("/dev/ttyUSB0")

@@ -58,6 +58,17 @@ Public Class SendTests
             Assert.Contains("missing.bmp", s.Messages.Single())
             Assert.True(s.Window.Button1.Enabled AndAlso s.Window.PathNameTB.Enabled AndAlso s.Window.cboComPort.Enabled)
         End Using
+        ' The stand-in can't make image/temp.bmp, ends and answers no more: Send stops with a
+        ' message and lets the file go.
+        Using line As New Line(True), s As New Session()
+            Directory.CreateDirectory(line.Folder & "/image/temp.bmp")
+            File.WriteAllBytes(line.Folder & "/pic.bmp", New Byte(249) {})
+            s.Window.PathNameTB.Text = line.Folder & "\pic.bmp"
+            s.ClickSend()
+            Assert.Equal("write err: Too long", s.Messages.Single())
+            File.Open(line.Folder & "/pic.bmp", FileMode.Open).Close()
+            Assert.True(s.Window.Button1.Enabled)
+        End Using
     End Sub
 
     <Fact>
