@@ -107,7 +107,7 @@ Public Class Form1
 
         ' The checksum is 5 XOR size XOR command XOR every data byte, taken before doubling. For
         ' "T" with no data: 5 Xor 0 Xor 84 = 81.
-        Dim chk As Byte = CByte(5)
+        Dim chk As Byte = 5
         ' Packet layout is 'S', size, command, data, checksum. Any of the later bytes equal to 'S'
         ' goes out twice through SendByte, so a lone 'S' only starts a packet.
         SerialPort1.Write("S")
